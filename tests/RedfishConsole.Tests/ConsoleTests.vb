@@ -1,7 +1,3 @@
-Imports System.Diagnostics
-Imports System.IO
-Imports Xunit
-
 Public Class ConsoleTests
 
     ''' <summary>
@@ -39,6 +35,18 @@ Public Class ConsoleTests
         Dim output As String = RunConsole("", "127.0.0.1:1", "admin", "secret", "HTTPS")
         Assert.Contains("Unknown protocol: HTTPS", output)
         Assert.DoesNotContain("Error URL", output)
+    End Sub
+
+    <Fact>
+    Public Sub HostThatDoesNotAnswerEnds()
+        Dim closed As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        closed.Start()
+        Dim port As Integer = CType(closed.LocalEndpoint, Net.IPEndPoint).Port
+        closed.Stop()
+        Dim output As String = RunConsole("discover", "127.0.0.1:" & port, "admin", "secret", "http")
+        Assert.Contains(" Error URL: http://127.0.0.1:" & port & "/redfish/v1", output)
+        Assert.DoesNotContain("Redfish Device found", output)
+        Assert.DoesNotContain("Choose option", output)
     End Sub
 
 End Class
