@@ -41,6 +41,7 @@ Module Program
                     If Environment.GetCommandLineArgs().Count = 6 AndAlso Environment.GetCommandLineArgs()(5).ToLower.equals("debug") Then
                         ApplicationDebug = True
                     End If
+                    RedFishApiStandard.RedfishApiClass.ApplicationDebug = ApplicationDebug
                     ' BaseDirectory is the folder of the program, so the dump files land next to
                     ' it.
                     Apppath = System.AppContext.BaseDirectory

@@ -14,6 +14,7 @@ Public Class Sensors
     Public OdataType As String
     Public Name As String
     Public Members As List(Of RedfishRef)
+    <JsonProperty(PropertyName:="Members@odata.count")>
     Public MembersOdataCount As Long
 
 End Class

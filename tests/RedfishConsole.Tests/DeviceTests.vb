@@ -66,4 +66,22 @@ Public Class DeviceTests
         Assert.Contains("Found 0 Chassis", output)
     End Sub
 
+    <Fact>
+    Public Sub DebugInAnyCasePrintsEachRequest()
+        Dim output As String = ConsoleTests.RunConsole("discover", HttpHost, "admin", "secret", "http", "Debug")
+        Assert.Contains("Calling getRedfishData: http://" & HttpHost & "/redfish/v1/Chassis/1U/Thermal", output)
+        Assert.Contains("Header: Server : Kestrel", output)
+        Assert.Contains("""Fan Redundancy""", output)
+    End Sub
+
+    <Fact>
+    Public Sub DiscoverSensorsReturnsNameMembersAndCount()
+        Dim api As New RedFishApiStandard.RedfishApiClass(HttpHost, "admin", "secret", False, RedFishApiStandard.RedfishApiClass.HTTPProtocol.http)
+        Assert.NotNull(api.redfishDiscoverRootService())
+        Dim sensors As RedFishApiStandard.Sensors = api.DiscoverSensors("/redfish/v1/Chassis/1U")
+        Assert.Equal("Chassis sensors", sensors.Name)
+        Assert.Equal("/redfish/v1/Chassis/1U/Sensors/CPU1Temp", sensors.Members(0).odataid)
+        Assert.Equal(2, sensors.MembersOdataCount)
+    End Sub
+
 End Class
