@@ -167,7 +167,7 @@ Module Program
                                     WriteLine("")
                                     If T.Temperatures.Count > 0 Then
                                         For Each Temp As RedFishApiStandard.Temperature In T.Temperatures
-                                            WriteLine(" Temp: " & Temp.Name & "Value: " & Temp.ReadingCelsius.ToString & " State: " & Temp.Status.State & " Health: " & Temp.Status.Health)
+                                            WriteLine(" Temp: " & Temp.Name & " Value: " & Temp.ReadingCelsius.ToString & " State: " & Temp.Status.State & " Health: " & Temp.Status.Health)
 
                                         Next
 

@@ -27,7 +27,7 @@ Public Class DeviceTests
         Assert.Contains("Found 2 Chassis", output)
         Assert.Contains("Chassis Type RackMount", output)
         Assert.Contains(" Fan : Fan1 Value: 4200 State: Enabled Health:  OK", output)
-        Assert.Contains(" Temp: CPU1 TempValue: 41 State: Enabled Health: OK", output)
+        Assert.Contains(" Temp: CPU1 Temp Value: 41 State: Enabled Health: OK", output)
         Assert.Contains(" Redundancy: Fan Redundancy Mode N+m", output)
         ' Only the RackMount chassis has its Thermal read.
         Assert.Single(output.Split(Environment.NewLine), Function(l) l = "Discover Thermal")
