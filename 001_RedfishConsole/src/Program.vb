@@ -267,7 +267,8 @@ Module Program
     ''' <summary>
     ''' Dump order is the root service, then each system with its processors, memory, NICs, graphics
     ''' and simple storage, then each chassis with power and thermal, then managers. Files go to
-    ''' Apppath with CleanIP as the name prefix.
+    ''' Apppath with CleanIP as the name prefix and, past the root, each member's place in its
+    ''' collection.
     ''' </summary>
     Sub RedfishDumpJson()
         Try
@@ -280,7 +281,7 @@ Module Program
                 Filename = api._Protocol & api._Host & "/redfish/v1"
                 CleanIP = CleanHostname(api._Host)
                 ' A file is written only when the fetch returned data and its Status is true.
-                Dim rr As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "") : If rr IsNot Nothing AndAlso rr.Status Then WriteJsonToFile(rr.JsonData, Apppath & CleanIP & "_rootservice_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                Dim rr As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "") : If rr IsNot Nothing AndAlso rr.Status Then WriteJsonToFile(rr.JsonData, Apppath & CleanIP & "_rootservice_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
 
                 'Get Systems data
@@ -288,12 +289,15 @@ Module Program
                 Dim RS_SystemsCollection As RedfishCollection = api.getSystemsRedfishCollection(Root)
 
                 For Each Member As RedfishRef In RS_SystemsCollection.Members
+                    ' Each system's files carry its place in the collection, so that several
+                    ' systems dumped in one minute do not overwrite each other.
+                    Dim Number As Integer = RS_SystemsCollection.Members.IndexOf(Member)
                     ' A Redfish @odata.id is a path from the host root, so it is appended directly
                     ' after protocol and host.
                     Filename = api._Protocol & api._Host & Member.odataid
                     Dim SystemsData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
                     If SystemsData IsNot Nothing Then
-                        If SystemsData.Status Then WriteJsonToFile(SystemsData.JsonData, Apppath & CleanIP & "_systems_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                        If SystemsData.Status Then WriteJsonToFile(SystemsData.JsonData, Apppath & CleanIP & "_systems_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
                         ' The system JSON just fetched is parsed again to find the links to its
                         ' sub-resources. Any link that is Nothing is skipped.
@@ -303,34 +307,34 @@ Module Program
                             If ComputerSystem.Processors IsNot Nothing Then
                                 Filename = api._Protocol & api._Host & ComputerSystem.Processors.odataid
                                 Dim ProcData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
-                                If ProcData IsNot Nothing AndAlso ProcData.Status Then WriteJsonToFile(ProcData.JsonData, Apppath & CleanIP & "_systems_processors_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                                If ProcData IsNot Nothing AndAlso ProcData.Status Then WriteJsonToFile(ProcData.JsonData, Apppath & CleanIP & "_systems_processors_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
                             End If
                             WriteLine("Dumping System Memory")
                             If ComputerSystem.Memory IsNot Nothing Then
                                 Filename = api._Protocol & api._Host & ComputerSystem.Memory.odataid
                                 Dim MemoryData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
-                                If MemoryData IsNot Nothing AndAlso MemoryData.Status Then WriteJsonToFile(MemoryData.JsonData, Apppath & CleanIP & "_systems_memory_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                                If MemoryData IsNot Nothing AndAlso MemoryData.Status Then WriteJsonToFile(MemoryData.JsonData, Apppath & CleanIP & "_systems_memory_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
                             End If
                             WriteLine("Dumping System EthernetInterfaces")
                             If ComputerSystem.EthernetInterfaces IsNot Nothing Then
                                 Filename = api._Protocol & api._Host & ComputerSystem.EthernetInterfaces.odataid
                                 Dim NicData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
-                                If NicData IsNot Nothing AndAlso NicData.Status Then WriteJsonToFile(NicData.JsonData, Apppath & CleanIP & "_systems_ethernetinterfaces_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                                If NicData IsNot Nothing AndAlso NicData.Status Then WriteJsonToFile(NicData.JsonData, Apppath & CleanIP & "_systems_ethernetinterfaces_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
                             End If
                             WriteLine("Dumping System GraphicControllers")
                             If ComputerSystem.GraphicsControllers IsNot Nothing Then
                                 Filename = api._Protocol & api._Host & ComputerSystem.GraphicsControllers.odataid
                                 Dim StorageData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
-                                If StorageData IsNot Nothing AndAlso StorageData.Status Then WriteJsonToFile(StorageData.JsonData, Apppath & CleanIP & "_systems_graphicscontrollers_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                                If StorageData IsNot Nothing AndAlso StorageData.Status Then WriteJsonToFile(StorageData.JsonData, Apppath & CleanIP & "_systems_graphicscontrollers_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
                             End If
                             WriteLine("Dumping System SimpleStorage")
                             If ComputerSystem.SimpleStorage IsNot Nothing Then
                                 Filename = api._Protocol & api._Host & ComputerSystem.SimpleStorage.odataid
                                 Dim StorageData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
-                                If StorageData IsNot Nothing AndAlso StorageData.Status Then WriteJsonToFile(StorageData.JsonData, Apppath & CleanIP & "_systems_simplestorage_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                                If StorageData IsNot Nothing AndAlso StorageData.Status Then WriteJsonToFile(StorageData.JsonData, Apppath & CleanIP & "_systems_simplestorage_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
                             End If
 
                         End If
@@ -343,10 +347,11 @@ Module Program
                 Dim RS_ChassisCollection As RedfishCollection = api.getChassisRedfishCollection(Root)
 
                 For Each Member As RedfishRef In RS_ChassisCollection.Members
+                    Dim Number As Integer = RS_ChassisCollection.Members.IndexOf(Member)
                     Filename = api._Protocol & api._Host & Member.odataid
                     Dim ChassisData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
                     If ChassisData IsNot Nothing Then
-                        If ChassisData.Status Then WriteJsonToFile(ChassisData.JsonData, Apppath & CleanIP & "_chassis_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                        If ChassisData.Status Then WriteJsonToFile(ChassisData.JsonData, Apppath & CleanIP & "_chassis_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
                         ' The chassis JSON is parsed the same way, to follow its Power and Thermal
                         ' links.
@@ -356,13 +361,13 @@ Module Program
                             If Chassis.Power IsNot Nothing Then
                                 Filename = api._Protocol & api._Host & Chassis.Power.odataid
                                 Dim PowerData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
-                                If PowerData IsNot Nothing AndAlso PowerData.Status Then WriteJsonToFile(PowerData.JsonData, Apppath & CleanIP & "_chassis_power_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                                If PowerData IsNot Nothing AndAlso PowerData.Status Then WriteJsonToFile(PowerData.JsonData, Apppath & CleanIP & "_chassis_power_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
                             End If
                             WriteLine("Dumping Chassis Thermal")
                             If Chassis.Thermal IsNot Nothing Then
                                 Filename = api._Protocol & api._Host & Chassis.Thermal.odataid
                                 Dim StorageData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
-                                If StorageData IsNot Nothing AndAlso StorageData.Status Then WriteJsonToFile(StorageData.JsonData, Apppath & CleanIP & "_chassis_thermal_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                                If StorageData IsNot Nothing AndAlso StorageData.Status Then WriteJsonToFile(StorageData.JsonData, Apppath & CleanIP & "_chassis_thermal_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
                             End If
 
                         End If
@@ -372,9 +377,10 @@ Module Program
                 WriteLine("Dumping Managers")
                 Dim RS_managersCollection As RedfishCollection = api.getManagersRedfishCollection(Root)
                 For Each Member As RedfishRef In RS_managersCollection.Members
+                    Dim Number As Integer = RS_managersCollection.Members.IndexOf(Member)
                     Filename = api._Protocol & api._Host & Member.odataid
                     Dim ManagerData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
-                    If ManagerData IsNot Nothing AndAlso ManagerData.Status Then WriteJsonToFile(ManagerData.JsonData, Apppath & CleanIP & "_managers_" & Date.Now.ToString("yyyyddMhhmm") & ".json")
+                    If ManagerData IsNot Nothing AndAlso ManagerData.Status Then WriteJsonToFile(ManagerData.JsonData, Apppath & CleanIP & "_managers_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
                 Next
 
             End If

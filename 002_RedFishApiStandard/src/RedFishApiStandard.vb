@@ -426,7 +426,7 @@ Public Class RedfishApiClass
                     Console.ResetColor() 'Reset console color to the current command line style
                 End If
 
-                rf.Status = True
+                rf.Status = False
                 Return rf
             End If
 

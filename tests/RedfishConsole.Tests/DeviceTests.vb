@@ -42,11 +42,18 @@ Public Class DeviceTests
             File.Delete(old)
         Next
         ConsoleTests.RunConsole("dump", HttpHost, "admin", "secret", "http")
-        Dim names As String() = Directory.GetFiles(AppContext.BaseDirectory, "127.0.0.1_*.json").Select(Function(f) Path.GetFileName(f)).ToArray()
+        Dim files As String() = Directory.GetFiles(AppContext.BaseDirectory, "127.0.0.1_*.json")
+        Dim names As String() = files.Select(Function(f) Path.GetFileName(f)).ToArray()
         For Each kind As String In {"rootservice", "systems", "systems_processors", "systems_memory", "systems_ethernetinterfaces",
                                     "systems_graphicscontrollers", "systems_simplestorage", "chassis", "chassis_power", "chassis_thermal", "managers"}
-            Assert.True(names.Any(Function(n) Text.RegularExpressions.Regex.IsMatch(n, "^127\.0\.0\.1_" & kind & "_\d+\.json$")), kind)
+            Assert.True(names.Any(Function(n) Text.RegularExpressions.Regex.IsMatch(n, "^127\.0\.0\.1_" & kind & "_(\d+_)?\d+\.json$")), kind)
         Next
+        ' The stand-in holds two systems, two chassis and two managers: each keeps its own file.
+        For Each kind As String In {"systems", "chassis", "managers"}
+            Assert.Equal(2, names.Count(Function(n) Text.RegularExpressions.Regex.IsMatch(n, "^127\.0\.0\.1_" & kind & "_\d+_\d+\.json$")))
+        Next
+        ' The second system's Processors link answers 404, which writes no file.
+        Assert.All(files, Sub(f) Assert.NotEqual(0, New FileInfo(f).Length))
         Assert.Contains("""Fan1""", File.ReadAllText(Directory.GetFiles(AppContext.BaseDirectory, "127.0.0.1_chassis_thermal_*.json")(0)))
     End Sub
 
