@@ -83,6 +83,8 @@ Module Program
                         ShowRedfishMenu()
                     End If
 
+                Case Else
+                    WriteLine("redfishconsole.exe <IPaddress> <username> <password> <protocol>")
             End Select
         End If
     End Sub
@@ -115,7 +117,7 @@ Module Program
     End Sub
 
     ''' <summary>
-    ''' An exception at any point ends the whole listing. The empty Catch means no message is shown.
+    ''' An exception at any point ends the whole listing, and its message is shown.
     ''' </summary>
     Public Sub RedfishDiscover()
         Try
@@ -260,7 +262,7 @@ Module Program
                 ForegroundColor = ConsoleColor.Red : WriteLine("No Redfish Devicce") : ResetColor()
             End If
         Catch ex As Exception
-
+            WriteLine("Error in RedfishDiscover " & ex.Message.ToString)
         End Try
     End Sub
 
@@ -386,7 +388,7 @@ Module Program
             End If
 
         Catch ex As Exception
-
+            WriteLine("Error in RedfishDumpJson " & ex.Message.ToString)
         End Try
     End Sub
 

@@ -29,7 +29,7 @@ Public Class RedfishApiClass
             statkeyrecord = JsonConvert.DeserializeObject(Of RootService)(json, settings)
 
         Catch ex As Exception
-
+            Console.WriteLine("Error in getRootServiceData " & ex.Message.ToString())
         End Try
         Return statkeyrecord
     End Function
