@@ -23,23 +23,22 @@ Public Class RedfishApiClass
     Public Function getRootServiceData(json As String) As RootService
         Dim settings As New JsonSerializerSettings
         settings.NullValueHandling = NullValueHandling.Ignore
-        Dim statkeyrecord As RootService
+        Dim rootservice As RootService
 
         Try
-            statkeyrecord = JsonConvert.DeserializeObject(Of RootService)(json, settings)
+            rootservice = JsonConvert.DeserializeObject(Of RootService)(json, settings)
 
         Catch ex As Exception
-            Console.WriteLine("Error in getRootServiceData " & ex.Message.ToString())
+            Console.WriteLine("Error in getRootServiceData " & ex.Message)
         End Try
-        Return statkeyrecord
+        Return rootservice
     End Function
     Public Function getChassisFromJson(json As String) As Chassis
         Dim settings As New JsonSerializerSettings
         settings.NullValueHandling = NullValueHandling.Ignore
 
         Try
-            Dim statkeyrecord As Chassis = JsonConvert.DeserializeObject(Of Chassis)(json, settings)
-            Return statkeyrecord
+            Return JsonConvert.DeserializeObject(Of Chassis)(json, settings)
         Catch ex As Exception
             Return Nothing
         Finally
@@ -52,8 +51,7 @@ Public Class RedfishApiClass
         settings.NullValueHandling = NullValueHandling.Ignore
 
         Try
-            Dim statkeyrecord As ComputerSystem = JsonConvert.DeserializeObject(Of ComputerSystem)(json, settings)
-            Return statkeyrecord
+            Return JsonConvert.DeserializeObject(Of ComputerSystem)(json, settings)
         Catch ex As Exception
             Return Nothing
         Finally
@@ -65,8 +63,7 @@ Public Class RedfishApiClass
         settings.NullValueHandling = NullValueHandling.Ignore
 
         Try
-            Dim statkeyrecord As Storage = JsonConvert.DeserializeObject(Of Storage)(json, settings)
-            Return statkeyrecord
+            Return JsonConvert.DeserializeObject(Of Storage)(json, settings)
         Catch ex As Exception
             Return Nothing
         Finally
@@ -98,14 +95,14 @@ Public Class RedfishApiClass
 
     Public Function redfishDiscoverChassis(root As RootService) As List(Of Chassis)
         Dim ref As String = ""
-        Dim strandings As RedfishCollection
+        Dim chassiscoll As RedfishCollection
         Dim ChassisList As New List(Of Chassis)
         Try
             If root IsNot Nothing Then
-                strandings = getChassisRedfishCollection(root)
-                If strandings IsNot Nothing Then
-                    If strandings.Members.Count > 0 Then
-                        For Each item As RedfishRef In strandings.Members
+                chassiscoll = getChassisRedfishCollection(root)
+                If chassiscoll IsNot Nothing Then
+                    If chassiscoll.Members.Count > 0 Then
+                        For Each item As RedfishRef In chassiscoll.Members
                             ref = _Protocol & _Host & item.odataid
                             Dim result As RedFishData = getRedfishData(ref)
                             If result IsNot Nothing Then
@@ -123,7 +120,7 @@ Public Class RedfishApiClass
         Catch ex As Exception
             Return Nothing
         Finally
-            strandings = Nothing
+            chassiscoll = Nothing
             ChassisList = Nothing
         End Try
 
@@ -163,7 +160,7 @@ Public Class RedfishApiClass
     Public Function redfishDiscoverStorage(System As ComputerSystem) As List(Of Storage)
         Dim ref As String = ""
         Dim storagecoll As RedfishCollection
-        Dim Systems As New List(Of Storage)
+        Dim StorageList As New List(Of Storage)
         Try
             If System IsNot Nothing Then
                 storagecoll = getStorageRedfishCollection(System)
@@ -174,20 +171,20 @@ Public Class RedfishApiClass
                             Dim result As RedFishData = getRedfishData(ref)
                             If result IsNot Nothing Then
                                 If result.Status Then
-                                    Dim sys As Storage = getStorageFromJson(result.JsonData)
-                                    Systems.Add(sys)
+                                    Dim storage As Storage = getStorageFromJson(result.JsonData)
+                                    StorageList.Add(storage)
                                 End If
                             End If
                         Next
                     End If
                 End If
             End If
-            Return Systems
+            Return StorageList
         Catch ex As Exception
             Return Nothing
         Finally
             storagecoll = Nothing
-            Systems = Nothing
+            StorageList = Nothing
         End Try
 
     End Function
@@ -273,7 +270,7 @@ Public Class RedfishApiClass
 
             Return JsonConvert.DeserializeObject(Of Thermal)(getRedfishData(redref).JsonData, settings)
         Catch ex As Exception
-            Console.WriteLine("Error in DiscoverThermal " & ex.Message.ToString())
+            Console.WriteLine("Error in DiscoverThermal " & ex.Message)
             Return Nothing
         End Try
     End Function
@@ -287,7 +284,7 @@ Public Class RedfishApiClass
 
             Return JsonConvert.DeserializeObject(Of Sensors)(getRedfishData(redref).JsonData, settings)
         Catch ex As Exception
-            Console.WriteLine("Error in DiscoverSensors " & ex.Message.ToString())
+            Console.WriteLine("Error in DiscoverSensors " & ex.Message)
             Return Nothing
         End Try
     End Function
@@ -295,7 +292,7 @@ Public Class RedfishApiClass
 #End Region
 #Region "Class parameters"
     ''' <param name="Hostname">Hostname or IP address of the redfish host</param>
-    ''' <param name="prot">Network procotol HTTP or HTTPS</param>
+    ''' <param name="prot">Network protocol HTTP or HTTPS</param>
     Public Sub New(Hostname As String, Optional prot As HTTPProtocol = HTTPProtocol.https)
         Try
             _Host = Hostname
@@ -315,7 +312,7 @@ Public Class RedfishApiClass
     ''' <param name="Hostname">Hostname or IP address of the redfish host</param>
     ''' <param name="Username">Username to connect to Redfish API</param>
     ''' <param name="Password">Password of the username to connect to Redfish API</param>
-    ''' <param name="prot">Network procotol HTTP or HTTPS</param>
+    ''' <param name="prot">Network protocol HTTP or HTTPS</param>
     Public Sub New(Hostname As String, Username As String, Password As String, Optional debugstate As Boolean = False, Optional prot As HTTPProtocol = HTTPProtocol.https)
 
         Try
@@ -431,7 +428,7 @@ Public Class RedfishApiClass
             End If
 
         Catch ex As Exception
-            Console.WriteLine("getRedfishData Error " & ex.Message.ToString())
+            Console.WriteLine("getRedfishData Error " & ex.Message)
             rf.Status = False
             Return rf
         Finally
@@ -439,7 +436,7 @@ Public Class RedfishApiClass
         End Try
     End Function
 
-    Public Function CheckRemoteserverCertificate(ender As Object, certificate As X509Certificate, chain As X509Chain, sslPolicyErrors As SslPolicyErrors) As Boolean
+    Public Function CheckRemoteserverCertificate(sender As Object, certificate As X509Certificate, chain As X509Chain, sslPolicyErrors As SslPolicyErrors) As Boolean
         Try
             Return True
         Catch ex As Exception
