@@ -262,7 +262,7 @@ Module Program
                 ForegroundColor = ConsoleColor.Red : WriteLine("No Redfish Devicce") : ResetColor()
             End If
         Catch ex As Exception
-            WriteLine("Error in RedfishDiscover " & ex.Message.ToString)
+            WriteLine("Error in RedfishDiscover " & ex.Message)
         End Try
     End Sub
 
@@ -277,13 +277,13 @@ Module Program
 
             If Root IsNot Nothing Then
                 WriteLine("Dumping Root")
-                Dim Filename As String = ""
-                ' "/redfish/v1" is the fixed Redfish service root. The request URL is the
-                ' protocol, then the host, then this path.
-                Filename = api._Protocol & api._Host & "/redfish/v1"
+                Dim Url As String = ""
+                ' The request URL is the protocol, then the host, then the fixed Redfish service
+                ' root.
+                Url = api._Protocol & api._Host & api.RedfishDiscoveryUri
                 CleanIP = CleanHostname(api._Host)
                 ' A file is written only when the fetch returned data and its Status is true.
-                Dim rr As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "") : If rr IsNot Nothing AndAlso rr.Status Then WriteJsonToFile(rr.JsonData, Apppath & CleanIP & "_rootservice_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
+                Dim RootData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "") : If RootData IsNot Nothing AndAlso RootData.Status Then WriteJsonToFile(RootData.JsonData, Apppath & CleanIP & "_rootservice_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
 
                 'Get Systems data
@@ -296,8 +296,8 @@ Module Program
                     Dim Number As Integer = RS_SystemsCollection.Members.IndexOf(Member)
                     ' A Redfish @odata.id is a path from the host root, so it is appended directly
                     ' after protocol and host.
-                    Filename = api._Protocol & api._Host & Member.odataid
-                    Dim SystemsData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
+                    Url = api._Protocol & api._Host & Member.odataid
+                    Dim SystemsData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "")
                     If SystemsData IsNot Nothing Then
                         If SystemsData.Status Then WriteJsonToFile(SystemsData.JsonData, Apppath & CleanIP & "_systems_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
@@ -307,35 +307,35 @@ Module Program
                         If ComputerSystem IsNot Nothing Then
                             WriteLine("Dumping System Processors")
                             If ComputerSystem.Processors IsNot Nothing Then
-                                Filename = api._Protocol & api._Host & ComputerSystem.Processors.odataid
-                                Dim ProcData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
+                                Url = api._Protocol & api._Host & ComputerSystem.Processors.odataid
+                                Dim ProcData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "")
                                 If ProcData IsNot Nothing AndAlso ProcData.Status Then WriteJsonToFile(ProcData.JsonData, Apppath & CleanIP & "_systems_processors_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
                             End If
                             WriteLine("Dumping System Memory")
                             If ComputerSystem.Memory IsNot Nothing Then
-                                Filename = api._Protocol & api._Host & ComputerSystem.Memory.odataid
-                                Dim MemoryData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
+                                Url = api._Protocol & api._Host & ComputerSystem.Memory.odataid
+                                Dim MemoryData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "")
                                 If MemoryData IsNot Nothing AndAlso MemoryData.Status Then WriteJsonToFile(MemoryData.JsonData, Apppath & CleanIP & "_systems_memory_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
                             End If
                             WriteLine("Dumping System EthernetInterfaces")
                             If ComputerSystem.EthernetInterfaces IsNot Nothing Then
-                                Filename = api._Protocol & api._Host & ComputerSystem.EthernetInterfaces.odataid
-                                Dim NicData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
+                                Url = api._Protocol & api._Host & ComputerSystem.EthernetInterfaces.odataid
+                                Dim NicData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "")
                                 If NicData IsNot Nothing AndAlso NicData.Status Then WriteJsonToFile(NicData.JsonData, Apppath & CleanIP & "_systems_ethernetinterfaces_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
                             End If
                             WriteLine("Dumping System GraphicControllers")
                             If ComputerSystem.GraphicsControllers IsNot Nothing Then
-                                Filename = api._Protocol & api._Host & ComputerSystem.GraphicsControllers.odataid
-                                Dim StorageData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
-                                If StorageData IsNot Nothing AndAlso StorageData.Status Then WriteJsonToFile(StorageData.JsonData, Apppath & CleanIP & "_systems_graphicscontrollers_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
+                                Url = api._Protocol & api._Host & ComputerSystem.GraphicsControllers.odataid
+                                Dim GraphicsData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "")
+                                If GraphicsData IsNot Nothing AndAlso GraphicsData.Status Then WriteJsonToFile(GraphicsData.JsonData, Apppath & CleanIP & "_systems_graphicscontrollers_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
                             End If
                             WriteLine("Dumping System SimpleStorage")
                             If ComputerSystem.SimpleStorage IsNot Nothing Then
-                                Filename = api._Protocol & api._Host & ComputerSystem.SimpleStorage.odataid
-                                Dim StorageData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
+                                Url = api._Protocol & api._Host & ComputerSystem.SimpleStorage.odataid
+                                Dim StorageData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "")
                                 If StorageData IsNot Nothing AndAlso StorageData.Status Then WriteJsonToFile(StorageData.JsonData, Apppath & CleanIP & "_systems_simplestorage_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
                             End If
 
@@ -350,8 +350,8 @@ Module Program
 
                 For Each Member As RedfishRef In RS_ChassisCollection.Members
                     Dim Number As Integer = RS_ChassisCollection.Members.IndexOf(Member)
-                    Filename = api._Protocol & api._Host & Member.odataid
-                    Dim ChassisData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
+                    Url = api._Protocol & api._Host & Member.odataid
+                    Dim ChassisData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "")
                     If ChassisData IsNot Nothing Then
                         If ChassisData.Status Then WriteJsonToFile(ChassisData.JsonData, Apppath & CleanIP & "_chassis_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
 
@@ -361,15 +361,15 @@ Module Program
                         If Chassis IsNot Nothing Then
                             WriteLine("Dumping Chassis Power")
                             If Chassis.Power IsNot Nothing Then
-                                Filename = api._Protocol & api._Host & Chassis.Power.odataid
-                                Dim PowerData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
+                                Url = api._Protocol & api._Host & Chassis.Power.odataid
+                                Dim PowerData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "")
                                 If PowerData IsNot Nothing AndAlso PowerData.Status Then WriteJsonToFile(PowerData.JsonData, Apppath & CleanIP & "_chassis_power_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
                             End If
                             WriteLine("Dumping Chassis Thermal")
                             If Chassis.Thermal IsNot Nothing Then
-                                Filename = api._Protocol & api._Host & Chassis.Thermal.odataid
-                                Dim StorageData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
-                                If StorageData IsNot Nothing AndAlso StorageData.Status Then WriteJsonToFile(StorageData.JsonData, Apppath & CleanIP & "_chassis_thermal_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
+                                Url = api._Protocol & api._Host & Chassis.Thermal.odataid
+                                Dim ThermalData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "")
+                                If ThermalData IsNot Nothing AndAlso ThermalData.Status Then WriteJsonToFile(ThermalData.JsonData, Apppath & CleanIP & "_chassis_thermal_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
                             End If
 
                         End If
@@ -380,15 +380,15 @@ Module Program
                 Dim RS_managersCollection As RedfishCollection = api.getManagersRedfishCollection(Root)
                 For Each Member As RedfishRef In RS_managersCollection.Members
                     Dim Number As Integer = RS_managersCollection.Members.IndexOf(Member)
-                    Filename = api._Protocol & api._Host & Member.odataid
-                    Dim ManagerData As RedFishApiStandard.RedFishData = api.getRedfishData(Filename, True, "")
+                    Url = api._Protocol & api._Host & Member.odataid
+                    Dim ManagerData As RedFishApiStandard.RedFishData = api.getRedfishData(Url, True, "")
                     If ManagerData IsNot Nothing AndAlso ManagerData.Status Then WriteJsonToFile(ManagerData.JsonData, Apppath & CleanIP & "_managers_" & Number & "_" & Date.Now.ToString("yyyyddMHHmm") & ".json")
                 Next
 
             End If
 
         Catch ex As Exception
-            WriteLine("Error in RedfishDumpJson " & ex.Message.ToString)
+            WriteLine("Error in RedfishDumpJson " & ex.Message)
         End Try
     End Sub
 
@@ -404,7 +404,7 @@ Module Program
                 MySW.Write(Json)
             End Using
         Catch ex As Exception
-            WriteLine("Error in WriteJsonToFile " & ex.Message.ToString)
+            WriteLine("Error in WriteJsonToFile " & ex.Message)
         End Try
     End Function
 
